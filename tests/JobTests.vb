@@ -103,6 +103,7 @@ Public Class JobTests
         Assert.Contains("仕入先別仕入推移表(前１２月)", strText)
         Assert.Contains("青果仕入", strText)
         Assert.Contains("[ 店舗計 ]", strText)
+        Assert.Matches("4,000 +12,000 *\r?\n.*80\.00% +78\.69%", strText)
         Assert.Contains("店舗合計", strText)
         Assert.Contains("80.00%", strText)
     End Sub
