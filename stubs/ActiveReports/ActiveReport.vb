@@ -36,12 +36,6 @@ Public Class FieldCollection
         Return mdicFields.ContainsKey(strName)
     End Function
 
-    Public ReadOnly Property Count As Integer
-        Get
-            Return mdicFields.Count
-        End Get
-    End Property
-
     ''' <summary>今の値の控え。</summary>
     Friend Function Snapshot() As Dictionary(Of String, Object)
         Dim dic As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)

@@ -62,36 +62,3 @@ Public Class Line
     Inherits ReportControl
 End Class
 #End Region
-
-#Region "部品の一覧"
-''' <summary>レイアウトに書かれた順に部品を持つ一覧。番号で引く。</summary>
-Public Class ControlCollection
-    Implements IEnumerable(Of ReportControl)
-
-    Private ReadOnly mlstControls As New List(Of ReportControl)
-
-    Default Public ReadOnly Property Item(ByVal intIndex As Integer) As ReportControl
-        Get
-            Return mlstControls(intIndex)
-        End Get
-    End Property
-
-    Public ReadOnly Property Count As Integer
-        Get
-            Return mlstControls.Count
-        End Get
-    End Property
-
-    Friend Sub Add(ByVal c As ReportControl)
-        mlstControls.Add(c)
-    End Sub
-
-    Public Function GetEnumerator() As IEnumerator(Of ReportControl) Implements IEnumerable(Of ReportControl).GetEnumerator
-        Return mlstControls.GetEnumerator()
-    End Function
-
-    Private Function GetEnumerator1() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-        Return mlstControls.GetEnumerator()
-    End Function
-End Class
-#End Region

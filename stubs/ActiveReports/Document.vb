@@ -50,8 +50,6 @@ Public Class Document
 #Region "プロパティ"
     Public ReadOnly Property Pages As New List(Of DocumentPage)
     Public ReadOnly Property Bookmarks As New List(Of Bookmark)
-    ''' <summary>最後に Print で書いたスプールファイルのパス。</summary>
-    Public Property SpoolFileName As String = ""
 #End Region
 
 #Region "文字列化"
@@ -85,7 +83,7 @@ Public Class Document
 #Region "印刷"
     ''' <summary>
     ''' 印刷の代わりに、全頁を %TEMP%\MT2313_SPOOL\（プリンター名）.txt へ UTF-8 で書く（上書き）。
-    ''' プリンター名が空なら DefaultPrinterName。書いたパスを返し、SpoolFileName にも残す。
+    ''' プリンター名が空なら DefaultPrinterName。書いたパスを返す。
     ''' </summary>
     Public Function Print(ByVal strPrinterName As String) As String
         Dim strName As String = If(strPrinterName, "").Trim()
@@ -97,7 +95,6 @@ Public Class Document
         Directory.CreateDirectory(strFolder)
         Dim strFile As String = Path.Combine(strFolder, strName & ".txt")
         File.WriteAllText(strFile, GetText(), New UTF8Encoding(False))
-        SpoolFileName = strFile
         Return strFile
     End Function
 #End Region

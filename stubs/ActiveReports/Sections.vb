@@ -21,13 +21,13 @@ Public MustInherit Class Section
     Public Property Visible As Boolean = True
     Public Property BackColor As Color = Color.Empty
 
-    Private ReadOnly mControls As New ControlCollection
+    Private ReadOnly mControls As New List(Of ReportControl)
     Private ReadOnly mlstBookmarks As New List(Of String)
 
     ''' <summary>値を入れたあと、文字にする前に起きる。</summary>
     Public Event Format As EventHandler
 
-    Public ReadOnly Property Controls As ControlCollection
+    Public ReadOnly Property Controls As List(Of ReportControl)
         Get
             Return mControls
         End Get
@@ -151,39 +151,15 @@ End Class
 #Region "セクションの一覧"
 ''' <summary>レイアウトに書かれた順にセクションを持つ一覧。名前で引く。</summary>
 Public Class SectionCollection
-    Implements IEnumerable(Of Section)
+    Inherits List(Of Section)
 
-    Private ReadOnly mlstSections As New List(Of Section)
-
-    Default Public ReadOnly Property Item(ByVal strName As String) As Section
+    Default Public Overloads ReadOnly Property Item(ByVal strName As String) As Section
         Get
-            For Each s As Section In mlstSections
+            For Each s As Section In Me
                 If String.Equals(s.Name, strName, StringComparison.OrdinalIgnoreCase) Then Return s
             Next
             Throw New ArgumentException("セクションがありません: " & strName)
         End Get
     End Property
-
-    Public ReadOnly Property Count As Integer
-        Get
-            Return mlstSections.Count
-        End Get
-    End Property
-
-    Friend Sub Add(ByVal s As Section)
-        mlstSections.Add(s)
-    End Sub
-
-    Friend Sub Clear()
-        mlstSections.Clear()
-    End Sub
-
-    Public Function GetEnumerator() As IEnumerator(Of Section) Implements IEnumerable(Of Section).GetEnumerator
-        Return mlstSections.GetEnumerator()
-    End Function
-
-    Private Function GetEnumerator1() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-        Return mlstSections.GetEnumerator()
-    End Function
 End Class
 #End Region
