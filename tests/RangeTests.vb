@@ -49,8 +49,12 @@ Public Class RangeTests
                         frm.txt仕入先To.Text = "999"
                         frm.txt日付From.Text = "2026/13/45"
                         subキー(frm, Keys.F3)
+                        '有効なボタンだけがキーと同じ番号を通知する（誤りがあるので F6 は実行されない）
+                        For Each strKey In {"F2", "F6"}
+                            frm.CntFP.Controls.OfType(Of Button).First(Function(b) b.Text.StartsWith(strKey & vbCrLf)).PerformClick()
+                        Next
                     End Sub)
-        Assert.Equal({"3:False", "13:False", "3:True", "3:True", "3:True", "1:True"}, lstKey)
+        Assert.Equal({"3:False", "13:False", "3:True", "3:True", "3:True", "6:True", "1:True"}, lstKey)
     End Sub
 
     <Fact>
