@@ -87,6 +87,7 @@ Public Class ActiveReport
     ' 実行中の状態
     Private mlstGroups As List(Of GroupHeader)
     Private mintOpenGroups As Integer
+    Private mlstSums As List(Of TextBox)
     Private mPage As DocumentPage
     Private mintPageHeadLines As Integer
 #End Region
@@ -216,6 +217,7 @@ Public Class ActiveReport
             If TypeOf s Is GroupHeader Then mlstGroups.Add(CType(s, GroupHeader))
         Next
         mintOpenGroups = 0
+        mlstSums = fncSummaryBoxes()
 
         RaiseEvent DataInitialize(Me, EventArgs.Empty)
 
@@ -293,7 +295,7 @@ Public Class ActiveReport
         If gh.NewPage = NewPage.Before AndAlso fncPageHasBody() Then subBreakPage()
         gh.mintStartPage = mDocument.Pages.Count
         ' このグループで区切る集計を 0 に戻す
-        For Each t As TextBox In fncSummaryBoxes()
+        For Each t As TextBox In mlstSums
             If t.SummaryType = SummaryType.Sum AndAlso t.SummaryRunning <> SummaryRunning.All AndAlso
                String.Equals(t.SummaryGroup, gh.Name, StringComparison.OrdinalIgnoreCase) Then
                 t.mdecSum = 0
@@ -323,7 +325,7 @@ Public Class ActiveReport
 
     ''' <summary>Detail を 1 行出したあと、Sum の集計に今の行の値を足す。</summary>
     Private Sub subAddSums()
-        For Each t As TextBox In fncSummaryBoxes()
+        For Each t As TextBox In mlstSums
             If t.SummaryType = SummaryType.Sum AndAlso t.DataField <> "" AndAlso mFields.Contains(t.DataField) Then
                 t.mdecSum += fncToDecimal(mFields(t.DataField).Value)
             End If
