@@ -19,14 +19,19 @@ Public Class RuleTests
         Assert.Equal({20261213, 20261219}, {obj.mintStart週日付, obj.mintEnd週日付})
     End Sub
 
+    '締め月の初日（締日 int締日S で）と締日（締日 int締日E で）
+    Private Function fnc月(ByVal int締日S As Integer, ByVal int締日E As Integer, ByVal intDate As Integer) As Integer()
+        Return {fnc日付管理(1, int締日S, 4, intDate).mintStart月日付, fnc日付管理(1, int締日E, 4, intDate).mintEnd月日付}
+    End Function
+
     <Fact>
     Public Sub 締日の月は締日の翌日から()
-        Assert.Equal({20261121, 20261220}, {fnc日付管理(1, 20, 4, 20261220).mintStart月日付, fnc日付管理(1, 20, 4, 20261220).mintEnd月日付})
-        Assert.Equal({20261221, 20270120}, {fnc日付管理(1, 20, 4, 20261221).mintStart月日付, fnc日付管理(1, 20, 4, 20261221).mintEnd月日付})
+        Assert.Equal({20261121, 20261220}, fnc月(20, 20, 20261220))
+        Assert.Equal({20261221, 20270120}, fnc月(20, 20, 20261221))
         '月末締め（0 と 31）、うるう年、月末を過ぎる締日
-        Assert.Equal({20240201, 20240229}, {fnc日付管理(1, 0, 4, 20240215).mintStart月日付, fnc日付管理(1, 31, 4, 20240215).mintEnd月日付})
-        Assert.Equal({20240131, 20240229}, {fnc日付管理(1, 30, 4, 20240229).mintStart月日付, fnc日付管理(1, 30, 4, 20240229).mintEnd月日付})
-        Assert.Equal({20240301, 20240330}, {fnc日付管理(1, 30, 4, 20240301).mintStart月日付, fnc日付管理(1, 30, 4, 20240301).mintEnd月日付})
+        Assert.Equal({20240201, 20240229}, fnc月(0, 31, 20240215))
+        Assert.Equal({20240131, 20240229}, fnc月(30, 30, 20240229))
+        Assert.Equal({20240301, 20240330}, fnc月(30, 30, 20240301))
     End Sub
 
     <Fact>
