@@ -641,7 +641,7 @@ Public Class mFrmMT2313
                 ' 20240501 formats as 2024/05/01.
                 For mIntI = header_max To 0 Step -1
                     strData = strData & Format(gudtDataHani(mIntI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm15 & ","
-                    strData = strData & Format(gudtDataHani(mIntI).intDate_S, "0000/00/00") & "_" & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm17 & ","
+                    strData = strData & Format(gudtDataHani(mIntI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm17 & ","
                     Select Case gintRituType
                         Case 1
                             strData = strData & Format(gudtDataHani(mIntI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm1 & ","
