@@ -232,7 +232,8 @@ Public Class RptMT2313_Out
         Fields("TENPO_CD").Value = Format(mRow_Main("TENPO"), "####0")
         ' Store 99999 marks the all-store total row: it is named strTenpo & "合計", and its code
         ' controls are hidden. Both branches set Visible, so one row's state never carries into
-        ' the next. CInt throws if TENPO is DBNull.
+        ' the next; the store footer, formatted after this fetch, sets its code box again from the
+        ' code it prints. CInt throws if TENPO is DBNull.
         If CInt(mRow_Main("TENPO")) = 99999 Then
             Me.lblH_TENPO_CD.Visible = False
             Fields("H_TENPO_NM").Value = strTenpo & "合計"
@@ -466,6 +467,8 @@ Public Class RptMT2313_Out
 #End Region
 
     Private Sub GrpFTENPO_Format(sender As Object, e As EventArgs) Handles GrpFTENPO.Format
+        '店舗フッターは次の行を読んだ後に出るため、コードの表示は出すコード（閉じる店舗）で決める
+        Me.txtTENPO_CD.Visible = (Me.txtTENPO_CD.Text <> "99999")
 
         ' Only for rate type 3 are the store budget boxes overwritten from gdtbTenpo. For any
         ' other type they keep the values the layout gives them.
