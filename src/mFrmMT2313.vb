@@ -317,10 +317,9 @@ Public Class mFrmMT2313
             .CntHP.mcntHP_NAME(6) = Format(gintIni端末, "####0")
             .CntHP.mcntHP_NAME(7) = "担当者:"
             .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")
-            ' A printer name from the screen definition replaces header slot 11. C_担当者 is used
-            ' here only for its value.
+            ' A printer name from the screen definition replaces header slot 11.
             If Len(mXml画面定義.Xmlプリンター.Trim) > 0 Then
-                .CntHP.mcntHP_NAME(C_担当者) = mXml画面定義.Xmlプリンター
+                .CntHP.mcntHP_NAME(11) = mXml画面定義.Xmlプリンター
             End If
 
             .CntHP.mcntHP_Disp()
@@ -605,9 +604,9 @@ Public Class mFrmMT2313
         ' to 0). This must stay in step with fncCSV_Write_Item, which leaves out the _12 triple
         ' for type 4.
         If gint推移Type = 4 Then
-            header_max = C_担当者
+            header_max = 11
         Else
-            header_max = C_クラス
+            header_max = 12
         End If
 
         strData = ""
@@ -1143,8 +1142,7 @@ Public Class mFrmMT2313
 
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
         ' Each definition string begins with a Dummy field, so values start at index 1. A header
-        ' string needs at least 31 fields. Constants used as indices here stand only for their
-        ' numbers (C_得意先 = 10, C_レジ = 15, C_F設定 = 17), so renumbering them shifts fields.
+        ' string needs at least 31 fields.
         Dim i As Integer
 
         i = intI
@@ -1159,16 +1157,16 @@ Public Class mFrmMT2313
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm7 = strData(7)
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm8 = strData(8)
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm9 = strData(9)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm10 = strData(C_得意先)
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm10 = strData(10)
 
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm11 = strData(C_担当者)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm12 = strData(C_クラス)
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm11 = strData(11)
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm12 = strData(12)
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm13 = strData(13)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm14 = strData(C_レポート)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm15 = strData(C_レジ)
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm14 = strData(14)
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm15 = strData(15)
 
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm16 = strData(16)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm17 = strData(C_F設定)
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm17 = strData(17)
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm18 = strData(18)
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm19 = strData(19)
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm20 = strData(20)
@@ -1207,16 +1205,16 @@ Public Class mFrmMT2313
         gudtチェックボックス項目Data(i).mblnchkNm1Flag = strData(7)
         gudtチェックボックス項目Data(i).mintchkNm1_X = strData(8)
         gudtチェックボックス項目Data(i).mintchkNm1_Y = strData(9)
-        gudtチェックボックス項目Data(i).mstrchkNm1 = strData(C_得意先)
+        gudtチェックボックス項目Data(i).mstrchkNm1 = strData(10)
 
-        gudtチェックボックス項目Data(i).mblnchkNm2Flag = strData(C_担当者)
+        gudtチェックボックス項目Data(i).mblnchkNm2Flag = strData(11)
         gudtチェックボックス項目Data(i).mintchkNm2_X = strData(12)
         gudtチェックボックス項目Data(i).mintchkNm2_Y = strData(13)
-        gudtチェックボックス項目Data(i).mstrchkNm2 = strData(C_レポート)
+        gudtチェックボックス項目Data(i).mstrchkNm2 = strData(14)
 
-        gudtチェックボックス項目Data(i).mblnchkNm3Flag = strData(C_レジ)
+        gudtチェックボックス項目Data(i).mblnchkNm3Flag = strData(15)
         gudtチェックボックス項目Data(i).mintchkNm3_X = strData(16)
-        gudtチェックボックス項目Data(i).mintchkNm3_Y = strData(C_F設定)
+        gudtチェックボックス項目Data(i).mintchkNm3_Y = strData(17)
         gudtチェックボックス項目Data(i).mstrchkNm3 = strData(18)
 
         gudtチェックボックス項目Data(i).mblnchkNm4Flag = strData(19)
@@ -1256,16 +1254,16 @@ Public Class mFrmMT2313
         gudtラジオボックス項目Data(i).mblnchkNm1Flag = strData(7)
         gudtラジオボックス項目Data(i).mintchkNm1_X = strData(8)
         gudtラジオボックス項目Data(i).mintchkNm1_Y = strData(9)
-        gudtラジオボックス項目Data(i).mstrchkNm1 = strData(C_得意先)
+        gudtラジオボックス項目Data(i).mstrchkNm1 = strData(10)
 
-        gudtラジオボックス項目Data(i).mblnchkNm2Flag = strData(C_担当者)
+        gudtラジオボックス項目Data(i).mblnchkNm2Flag = strData(11)
         gudtラジオボックス項目Data(i).mintchkNm2_X = strData(12)
         gudtラジオボックス項目Data(i).mintchkNm2_Y = strData(13)
-        gudtラジオボックス項目Data(i).mstrchkNm2 = strData(C_レポート)
+        gudtラジオボックス項目Data(i).mstrchkNm2 = strData(14)
 
-        gudtラジオボックス項目Data(i).mblnchkNm3Flag = strData(C_レジ)
+        gudtラジオボックス項目Data(i).mblnchkNm3Flag = strData(15)
         gudtラジオボックス項目Data(i).mintchkNm3_X = strData(16)
-        gudtラジオボックス項目Data(i).mintchkNm3_Y = strData(C_F設定)
+        gudtラジオボックス項目Data(i).mintchkNm3_Y = strData(17)
         gudtラジオボックス項目Data(i).mstrchkNm3 = strData(18)
 
         gudtラジオボックス項目Data(i).mblnchkNm4Flag = strData(19)
@@ -1304,14 +1302,14 @@ Public Class mFrmMT2313
         gudt項目Data(i).mintTabStop = strData(7)
         gudt項目Data(i).mintHome = strData(8)
         gudt項目Data(i).mintOrder = strData(9)
-        gudt項目Data(i).mintNoteFlag = strData(C_得意先)
-        gudt項目Data(i).mstrNoteContents = strData(C_担当者)
+        gudt項目Data(i).mintNoteFlag = strData(10)
+        gudt項目Data(i).mstrNoteContents = strData(11)
         gudt項目Data(i).mintToTxtFlag = strData(12)
         gudt項目Data(i).mlngInitFrom = strData(13)
-        gudt項目Data(i).mlngInitTo = strData(C_レポート)
-        gudt項目Data(i).mintNnsMaxByte = strData(C_レジ)
+        gudt項目Data(i).mlngInitTo = strData(14)
+        gudt項目Data(i).mintNnsMaxByte = strData(15)
         gudt項目Data(i).mintCopyFlag = strData(16)
-        gudt項目Data(i).mstrMemo1 = strData(C_F設定)
+        gudt項目Data(i).mstrMemo1 = strData(17)
         gudt項目Data(i).mstrMemo2 = strData(18)
 
     End Sub
@@ -1742,7 +1740,7 @@ Public Class mFrmMT2313
                     frmS = New FrmMT2313_設定
                     frmS.ShowDialog()
                     frmS = Nothing
-                    .CntFP.cntsubFP_Disp(C_F終了)
+                    .CntFP.cntsubFP_Disp(1)
                 Case C_F終了
                     ' The operator chosen in the dialog is copied back so that FormClosed stores
                     ' it.
@@ -1869,7 +1867,7 @@ Public Class mFrmMT2313
         With gFrmプリント範囲
             If .mblnERR_On = True Then
                 With gobjCommDB
-                    If .FncGET_MSG(C_F設定, C_F設定) = True Then
+                    If .FncGET_MSG(17, 17) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                 End With
@@ -1880,7 +1878,7 @@ Public Class mFrmMT2313
 
             If (.chk1_1.Checked = False And .chk1_2.Checked = False) Then
                 With gobjCommDB
-                    If .FncGET_MSG(C_F設定, C_F設定) = True Then
+                    If .FncGET_MSG(17, 17) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                 End With
@@ -2013,9 +2011,9 @@ Public Class mFrmMT2313
             If gudt項目Data(C_商品).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txt商品From.Text) = 0 And CLng(gFrmプリント範囲.txt商品To.Text) >= 9999999999999 Then
                 Else
-                    .gPara基本(C_得意先).blnWhereFlag = True
-                    .gPara基本(C_得意先).lngFrom = gFrmプリント範囲.txt商品From.Text()
-                    .gPara基本(C_得意先).lngTo = gFrmプリント範囲.txt商品To.Text()
+                    .gPara基本(10).blnWhereFlag = True
+                    .gPara基本(10).lngFrom = gFrmプリント範囲.txt商品From.Text()
+                    .gPara基本(10).lngTo = gFrmプリント範囲.txt商品To.Text()
 
                 End If
             End If
@@ -2031,9 +2029,9 @@ Public Class mFrmMT2313
             If gudt項目Data(C_得意先).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txt得意先From.Text) = 0 And CLng(gFrmプリント範囲.txt得意先To.Text) >= 9999999999999 Then
                 Else
-                    .gPara基本(C_クラス).blnWhereFlag = True
-                    .gPara基本(C_クラス).lngFrom = gFrmプリント範囲.txt得意先From.Text()
-                    .gPara基本(C_クラス).lngTo = gFrmプリント範囲.txt得意先To.Text()
+                    .gPara基本(12).blnWhereFlag = True
+                    .gPara基本(12).lngFrom = gFrmプリント範囲.txt得意先From.Text()
+                    .gPara基本(12).lngTo = gFrmプリント範囲.txt得意先To.Text()
 
                 End If
             End If
@@ -2050,9 +2048,9 @@ Public Class mFrmMT2313
             If gudt項目Data(C_レポート).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txtレポートFrom.Text) = 0 And CLng(gFrmプリント範囲.txtレポートTo.Text) >= 9999 Then
                 Else
-                    .gPara基本(C_レジ).blnWhereFlag = True
-                    .gPara基本(C_レジ).lngFrom = gFrmプリント範囲.txtレポートFrom.Text()
-                    .gPara基本(C_レジ).lngTo = gFrmプリント範囲.txtレポートTo.Text()
+                    .gPara基本(15).blnWhereFlag = True
+                    .gPara基本(15).lngFrom = gFrmプリント範囲.txtレポートFrom.Text()
+                    .gPara基本(15).lngTo = gFrmプリント範囲.txtレポートTo.Text()
 
 
                 End If
@@ -2223,8 +2221,8 @@ Public Class mFrmMT2313
 
                 For mint = 0 To 12
 
-                    ' C_レジ is used here only for its value 15, so this pass shows 15 to 27.
-                    .CntFP.mcntFPintPbar(1) = mint + C_レジ
+                    ' This pass shows 15 to 27.
+                    .CntFP.mcntFPintPbar(1) = mint + 15
                     .CntFP.cntsubFP_Disp(6)
                     With gFrm集計明細
                         .gPara基本(1).blnWhereFlag = True
@@ -2241,7 +2239,7 @@ Public Class mFrmMT2313
                 .CntFP.mcntFPintPbar(1) = 28
 
             Else
-                .CntFP.mcntFPintPbar(1) = C_レジ
+                .CntFP.mcntFPintPbar(1) = 15
 
             End If
             .CntFP.cntsubFP_Disp(6)
@@ -2281,7 +2279,7 @@ Public Class mFrmMT2313
 
             If mdecRec_Cnt = 0 Then
                 With gobjCommDB
-                    If .FncGET_MSG(C_レジ, C_レジ) = True Then
+                    If .FncGET_MSG(15, 15) = True Then
                         MsgBox(.mstrMsg_1)
                     End If
                 End With
