@@ -1143,45 +1143,42 @@ Public Class mFrmMT2313
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
         ' Each definition string begins with a Dummy field, so values start at index 1. A header
         ' string needs at least 31 fields.
-        Dim i As Integer
 
-        i = intI
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm1 = strData(1)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm2 = strData(2)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm3 = strData(3)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm4 = strData(4)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm5 = strData(5)
 
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm1 = strData(1)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm2 = strData(2)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm3 = strData(3)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm4 = strData(4)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm5 = strData(5)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm6 = strData(6)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm7 = strData(7)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm8 = strData(8)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm9 = strData(9)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm10 = strData(10)
 
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm6 = strData(6)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm7 = strData(7)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm8 = strData(8)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm9 = strData(9)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm10 = strData(10)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm11 = strData(11)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm12 = strData(12)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm13 = strData(13)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm14 = strData(14)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm15 = strData(15)
 
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm11 = strData(11)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm12 = strData(12)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm13 = strData(13)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm14 = strData(14)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm15 = strData(15)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm16 = strData(16)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm17 = strData(17)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm18 = strData(18)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm19 = strData(19)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm20 = strData(20)
 
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm16 = strData(16)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm17 = strData(17)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm18 = strData(18)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm19 = strData(19)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm20 = strData(20)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm21 = strData(21)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm22 = strData(22)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm23 = strData(23)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm24 = strData(24)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm25 = strData(25)
 
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm21 = strData(21)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm22 = strData(22)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm23 = strData(23)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm24 = strData(24)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm25 = strData(25)
-
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm26 = strData(26)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm27 = strData(27)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm28 = strData(28)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm29 = strData(29)
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm30 = strData(30)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm26 = strData(26)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm27 = strData(27)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm28 = strData(28)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm29 = strData(29)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm30 = strData(30)
 
     End Sub
 
@@ -1191,46 +1188,43 @@ Public Class mFrmMT2313
     ''' come six boxes of four fields each: flag, X, Y and caption. At least 31 fields are needed.
     ''' </summary>
     Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer
 
-        i = intI
+        gudtチェックボックス項目Data(intI).mintFlag = strData(1)
+        gudtチェックボックス項目Data(intI).mstrGbxNm = strData(2)
+        gudtチェックボックス項目Data(intI).mintLocationX = strData(3)
+        gudtチェックボックス項目Data(intI).mintLocationY = strData(4)
+        gudtチェックボックス項目Data(intI).mintSizeWidth = strData(5)
+        gudtチェックボックス項目Data(intI).mintSizeHeight = strData(6)
 
-        gudtチェックボックス項目Data(i).mintFlag = strData(1)
-        gudtチェックボックス項目Data(i).mstrGbxNm = strData(2)
-        gudtチェックボックス項目Data(i).mintLocationX = strData(3)
-        gudtチェックボックス項目Data(i).mintLocationY = strData(4)
-        gudtチェックボックス項目Data(i).mintSizeWidth = strData(5)
-        gudtチェックボックス項目Data(i).mintSizeHeight = strData(6)
+        gudtチェックボックス項目Data(intI).mblnchkNm1Flag = strData(7)
+        gudtチェックボックス項目Data(intI).mintchkNm1_X = strData(8)
+        gudtチェックボックス項目Data(intI).mintchkNm1_Y = strData(9)
+        gudtチェックボックス項目Data(intI).mstrchkNm1 = strData(10)
 
-        gudtチェックボックス項目Data(i).mblnchkNm1Flag = strData(7)
-        gudtチェックボックス項目Data(i).mintchkNm1_X = strData(8)
-        gudtチェックボックス項目Data(i).mintchkNm1_Y = strData(9)
-        gudtチェックボックス項目Data(i).mstrchkNm1 = strData(10)
+        gudtチェックボックス項目Data(intI).mblnchkNm2Flag = strData(11)
+        gudtチェックボックス項目Data(intI).mintchkNm2_X = strData(12)
+        gudtチェックボックス項目Data(intI).mintchkNm2_Y = strData(13)
+        gudtチェックボックス項目Data(intI).mstrchkNm2 = strData(14)
 
-        gudtチェックボックス項目Data(i).mblnchkNm2Flag = strData(11)
-        gudtチェックボックス項目Data(i).mintchkNm2_X = strData(12)
-        gudtチェックボックス項目Data(i).mintchkNm2_Y = strData(13)
-        gudtチェックボックス項目Data(i).mstrchkNm2 = strData(14)
+        gudtチェックボックス項目Data(intI).mblnchkNm3Flag = strData(15)
+        gudtチェックボックス項目Data(intI).mintchkNm3_X = strData(16)
+        gudtチェックボックス項目Data(intI).mintchkNm3_Y = strData(17)
+        gudtチェックボックス項目Data(intI).mstrchkNm3 = strData(18)
 
-        gudtチェックボックス項目Data(i).mblnchkNm3Flag = strData(15)
-        gudtチェックボックス項目Data(i).mintchkNm3_X = strData(16)
-        gudtチェックボックス項目Data(i).mintchkNm3_Y = strData(17)
-        gudtチェックボックス項目Data(i).mstrchkNm3 = strData(18)
+        gudtチェックボックス項目Data(intI).mblnchkNm4Flag = strData(19)
+        gudtチェックボックス項目Data(intI).mintchkNm4_X = strData(20)
+        gudtチェックボックス項目Data(intI).mintchkNm4_Y = strData(21)
+        gudtチェックボックス項目Data(intI).mstrchkNm4 = strData(22)
 
-        gudtチェックボックス項目Data(i).mblnchkNm4Flag = strData(19)
-        gudtチェックボックス項目Data(i).mintchkNm4_X = strData(20)
-        gudtチェックボックス項目Data(i).mintchkNm4_Y = strData(21)
-        gudtチェックボックス項目Data(i).mstrchkNm4 = strData(22)
+        gudtチェックボックス項目Data(intI).mblnchkNm5Flag = strData(23)
+        gudtチェックボックス項目Data(intI).mintchkNm5_X = strData(24)
+        gudtチェックボックス項目Data(intI).mintchkNm5_Y = strData(25)
+        gudtチェックボックス項目Data(intI).mstrchkNm5 = strData(26)
 
-        gudtチェックボックス項目Data(i).mblnchkNm5Flag = strData(23)
-        gudtチェックボックス項目Data(i).mintchkNm5_X = strData(24)
-        gudtチェックボックス項目Data(i).mintchkNm5_Y = strData(25)
-        gudtチェックボックス項目Data(i).mstrchkNm5 = strData(26)
-
-        gudtチェックボックス項目Data(i).mblnchkNm6Flag = strData(27)
-        gudtチェックボックス項目Data(i).mintchkNm6_X = strData(28)
-        gudtチェックボックス項目Data(i).mintchkNm6_Y = strData(29)
-        gudtチェックボックス項目Data(i).mstrchkNm6 = strData(30)
+        gudtチェックボックス項目Data(intI).mblnchkNm6Flag = strData(27)
+        gudtチェックボックス項目Data(intI).mintchkNm6_X = strData(28)
+        gudtチェックボックス項目Data(intI).mintchkNm6_Y = strData(29)
+        gudtチェックボックス項目Data(intI).mstrchkNm6 = strData(30)
 
 
 
@@ -1240,46 +1234,43 @@ Public Class mFrmMT2313
     ''' Same layout as the checkboxes. For example, in Xmlラジオ2 index 10 is 前１２日.
     ''' </summary>
     Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer
 
-        i = intI
+        gudtラジオボックス項目Data(intI).mintFlag = strData(1)
+        gudtラジオボックス項目Data(intI).mstrGbxNm = strData(2)
+        gudtラジオボックス項目Data(intI).mintLocationX = strData(3)
+        gudtラジオボックス項目Data(intI).mintLocationY = strData(4)
+        gudtラジオボックス項目Data(intI).mintSizeWidth = strData(5)
+        gudtラジオボックス項目Data(intI).mintSizeHeight = strData(6)
 
-        gudtラジオボックス項目Data(i).mintFlag = strData(1)
-        gudtラジオボックス項目Data(i).mstrGbxNm = strData(2)
-        gudtラジオボックス項目Data(i).mintLocationX = strData(3)
-        gudtラジオボックス項目Data(i).mintLocationY = strData(4)
-        gudtラジオボックス項目Data(i).mintSizeWidth = strData(5)
-        gudtラジオボックス項目Data(i).mintSizeHeight = strData(6)
+        gudtラジオボックス項目Data(intI).mblnchkNm1Flag = strData(7)
+        gudtラジオボックス項目Data(intI).mintchkNm1_X = strData(8)
+        gudtラジオボックス項目Data(intI).mintchkNm1_Y = strData(9)
+        gudtラジオボックス項目Data(intI).mstrchkNm1 = strData(10)
 
-        gudtラジオボックス項目Data(i).mblnchkNm1Flag = strData(7)
-        gudtラジオボックス項目Data(i).mintchkNm1_X = strData(8)
-        gudtラジオボックス項目Data(i).mintchkNm1_Y = strData(9)
-        gudtラジオボックス項目Data(i).mstrchkNm1 = strData(10)
+        gudtラジオボックス項目Data(intI).mblnchkNm2Flag = strData(11)
+        gudtラジオボックス項目Data(intI).mintchkNm2_X = strData(12)
+        gudtラジオボックス項目Data(intI).mintchkNm2_Y = strData(13)
+        gudtラジオボックス項目Data(intI).mstrchkNm2 = strData(14)
 
-        gudtラジオボックス項目Data(i).mblnchkNm2Flag = strData(11)
-        gudtラジオボックス項目Data(i).mintchkNm2_X = strData(12)
-        gudtラジオボックス項目Data(i).mintchkNm2_Y = strData(13)
-        gudtラジオボックス項目Data(i).mstrchkNm2 = strData(14)
+        gudtラジオボックス項目Data(intI).mblnchkNm3Flag = strData(15)
+        gudtラジオボックス項目Data(intI).mintchkNm3_X = strData(16)
+        gudtラジオボックス項目Data(intI).mintchkNm3_Y = strData(17)
+        gudtラジオボックス項目Data(intI).mstrchkNm3 = strData(18)
 
-        gudtラジオボックス項目Data(i).mblnchkNm3Flag = strData(15)
-        gudtラジオボックス項目Data(i).mintchkNm3_X = strData(16)
-        gudtラジオボックス項目Data(i).mintchkNm3_Y = strData(17)
-        gudtラジオボックス項目Data(i).mstrchkNm3 = strData(18)
+        gudtラジオボックス項目Data(intI).mblnchkNm4Flag = strData(19)
+        gudtラジオボックス項目Data(intI).mintchkNm4_X = strData(20)
+        gudtラジオボックス項目Data(intI).mintchkNm4_Y = strData(21)
+        gudtラジオボックス項目Data(intI).mstrchkNm4 = strData(22)
 
-        gudtラジオボックス項目Data(i).mblnchkNm4Flag = strData(19)
-        gudtラジオボックス項目Data(i).mintchkNm4_X = strData(20)
-        gudtラジオボックス項目Data(i).mintchkNm4_Y = strData(21)
-        gudtラジオボックス項目Data(i).mstrchkNm4 = strData(22)
+        gudtラジオボックス項目Data(intI).mblnchkNm5Flag = strData(23)
+        gudtラジオボックス項目Data(intI).mintchkNm5_X = strData(24)
+        gudtラジオボックス項目Data(intI).mintchkNm5_Y = strData(25)
+        gudtラジオボックス項目Data(intI).mstrchkNm5 = strData(26)
 
-        gudtラジオボックス項目Data(i).mblnchkNm5Flag = strData(23)
-        gudtラジオボックス項目Data(i).mintchkNm5_X = strData(24)
-        gudtラジオボックス項目Data(i).mintchkNm5_Y = strData(25)
-        gudtラジオボックス項目Data(i).mstrchkNm5 = strData(26)
-
-        gudtラジオボックス項目Data(i).mblnchkNm6Flag = strData(27)
-        gudtラジオボックス項目Data(i).mintchkNm6_X = strData(28)
-        gudtラジオボックス項目Data(i).mintchkNm6_Y = strData(29)
-        gudtラジオボックス項目Data(i).mstrchkNm6 = strData(30)
+        gudtラジオボックス項目Data(intI).mblnchkNm6Flag = strData(27)
+        gudtラジオボックス項目Data(intI).mintchkNm6_X = strData(28)
+        gudtラジオボックス項目Data(intI).mintchkNm6_Y = strData(29)
+        gudtラジオボックス項目Data(intI).mstrchkNm6 = strData(30)
 
 
     End Sub
@@ -1290,27 +1281,24 @@ Public Class mFrmMT2313
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
 
-        Dim i As Integer
-        i = intI
-
-        gudt項目Data(i).mstrName = strData(1)
-        gudt項目Data(i).mintFlag = strData(2)
-        gudt項目Data(i).mintKey = strData(3)
-        gudt項目Data(i).mintPosX = strData(4)
-        gudt項目Data(i).mintPosY = strData(5)
-        gudt項目Data(i).mintIndex = strData(6)
-        gudt項目Data(i).mintTabStop = strData(7)
-        gudt項目Data(i).mintHome = strData(8)
-        gudt項目Data(i).mintOrder = strData(9)
-        gudt項目Data(i).mintNoteFlag = strData(10)
-        gudt項目Data(i).mstrNoteContents = strData(11)
-        gudt項目Data(i).mintToTxtFlag = strData(12)
-        gudt項目Data(i).mlngInitFrom = strData(13)
-        gudt項目Data(i).mlngInitTo = strData(14)
-        gudt項目Data(i).mintNnsMaxByte = strData(15)
-        gudt項目Data(i).mintCopyFlag = strData(16)
-        gudt項目Data(i).mstrMemo1 = strData(17)
-        gudt項目Data(i).mstrMemo2 = strData(18)
+        gudt項目Data(intI).mstrName = strData(1)
+        gudt項目Data(intI).mintFlag = strData(2)
+        gudt項目Data(intI).mintKey = strData(3)
+        gudt項目Data(intI).mintPosX = strData(4)
+        gudt項目Data(intI).mintPosY = strData(5)
+        gudt項目Data(intI).mintIndex = strData(6)
+        gudt項目Data(intI).mintTabStop = strData(7)
+        gudt項目Data(intI).mintHome = strData(8)
+        gudt項目Data(intI).mintOrder = strData(9)
+        gudt項目Data(intI).mintNoteFlag = strData(10)
+        gudt項目Data(intI).mstrNoteContents = strData(11)
+        gudt項目Data(intI).mintToTxtFlag = strData(12)
+        gudt項目Data(intI).mlngInitFrom = strData(13)
+        gudt項目Data(intI).mlngInitTo = strData(14)
+        gudt項目Data(intI).mintNnsMaxByte = strData(15)
+        gudt項目Data(intI).mintCopyFlag = strData(16)
+        gudt項目Data(intI).mstrMemo1 = strData(17)
+        gudt項目Data(intI).mstrMemo2 = strData(18)
 
     End Sub
 
