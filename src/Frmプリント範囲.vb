@@ -6,7 +6,7 @@ Public Class Frmプリント範囲
     Inherits System.Windows.Forms.Form
 
 #Region "変数定義域"
-    Public Event Frmプリント範囲_Out(ByVal e As Integer)
+    Public Event Frmプリント範囲_Out(ByVal intNo As Integer)
     Public Event Frmプリント範囲_ShownGo()
 
     Public mstr画面定義_File As String

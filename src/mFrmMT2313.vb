@@ -428,27 +428,24 @@ Public Class mFrmMT2313
     ''' </summary>
     Private Sub subCommand_処理()
 
-        Dim mint As Integer
-
         With gFrmプリント範囲
 
-            mint = C_ラジオ2
-            If .gudtラジオボックス項目Data(mint).mintFlag = 1 Then
+            If .gudtラジオボックス項目Data(C_ラジオ2).mintFlag = 1 Then
                 If gudtCommandData(1).mstrConnand = Nothing Then
-                    .gudtラジオボックス項目Data(mint).mblnchkNm3_Chk = True
+                    .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm3_Chk = True
                 ElseIf IsNumeric(gudtCommandData(1).mstrConnand) = False Then
-                    .gudtラジオボックス項目Data(mint).mblnchkNm3_Chk = True
+                    .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm3_Chk = True
                 ElseIf CInt(gudtCommandData(1).mstrConnand) = 0 Then
-                    .gudtラジオボックス項目Data(mint).mblnchkNm3_Chk = True
+                    .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm3_Chk = True
                 Else
                     Select Case CInt(gudtCommandData(1).mstrConnand)
-                        Case 1 : .gudtラジオボックス項目Data(mint).mblnchkNm1_Chk = True
-                        Case 2 : .gudtラジオボックス項目Data(mint).mblnchkNm2_Chk = True
-                        Case 3 : .gudtラジオボックス項目Data(mint).mblnchkNm3_Chk = True
-                        Case 4 : .gudtラジオボックス項目Data(mint).mblnchkNm4_Chk = True
-                        Case 5 : .gudtラジオボックス項目Data(mint).mblnchkNm5_Chk = True
-                        Case 6 : .gudtラジオボックス項目Data(mint).mblnchkNm6_Chk = True
-                        Case Else : .gudtラジオボックス項目Data(mint).mblnchkNm6_Chk = True
+                        Case 1 : .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm1_Chk = True
+                        Case 2 : .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm2_Chk = True
+                        Case 3 : .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm3_Chk = True
+                        Case 4 : .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm4_Chk = True
+                        Case 5 : .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm5_Chk = True
+                        Case 6 : .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm6_Chk = True
+                        Case Else : .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm6_Chk = True
                     End Select
                 End If
 
@@ -473,7 +470,6 @@ Public Class mFrmMT2313
 
     Private Sub subＣＳＶ書出処理()
 
-        Dim strFileName As String
         Dim lngStatus As Integer
 
         '-- CSV書出し
@@ -499,7 +495,6 @@ Public Class mFrmMT2313
 
         Call gobjCommDB.pfcCSV_Write_Main()
 
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
         lngStatus = gobjCommDB.mintCSV_Write_Status
         ' Only status 0 goes on to write. Any other status only shows its message.
         If lngStatus = 0 Then
@@ -1447,17 +1442,15 @@ Public Class mFrmMT2313
         gdtbTenpo.Columns("TOTAL").DefaultValue = 0
 
     End Sub
-    Private Sub subdtbData_To_dtbMain_Syori(ByVal intMode As Integer, ByVal [Type] As Integer)
-        Dim i As Integer
-        Dim rowMax As Integer
+    Private Sub subdtbData_To_dtbMain_Syori(ByVal intMode As Integer, ByVal intType As Integer)
+        Dim intI As Integer
 
         With gFrm集計明細
 
-            ' Copies every row of one period's result table into gdtbMain; [Type] is the period
+            ' Copies every row of one period's result table into gdtbMain; intType is the period
             ' slot 0 to 12.
-            rowMax = .gudtOutTable_1.Rows.Count
-            For i = 0 To rowMax - 1 Step 1
-                Call subRowData_Syori(intMode, [Type], .gudtOutTable_1.Rows(i))
+            For intI = 0 To .gudtOutTable_1.Rows.Count - 1
+                Call subRowData_Syori(intMode, intType, .gudtOutTable_1.Rows(intI))
             Next
 
         End With
@@ -1699,7 +1692,7 @@ Public Class mFrmMT2313
     End Sub
 
 
-    Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
+    Private Sub gFrmプリント範囲_Out(ByVal intNo As Integer)
 
         Dim frmhokan As New mFrmRptPrint
         Dim intPDF_Flag As Integer
@@ -1723,7 +1716,7 @@ Public Class mFrmMT2313
                 gintRbnFlag1 = 2
             End If
 
-            Select Case e
+            Select Case intNo
                 Case C_F設定
                     frmS = New FrmMT2313_設定
                     frmS.ShowDialog()
@@ -1840,8 +1833,6 @@ Public Class mFrmMT2313
                     End If
             End Select
         End With
-
-        e = 0
 
     End Sub
 
@@ -2064,7 +2055,6 @@ Public Class mFrmMT2313
     '**********************************************************************
     Private Function subPDFFile_Out() As Integer
 
-        Dim strFileName As String
         Dim lngStatus As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(gHeaderTitle, "　", "") & "ＰＤＦ書出し"
@@ -2075,7 +2065,6 @@ Public Class mFrmMT2313
 
         Call gobjCommDB.pfcCSV_Write_Main()
 
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
         lngStatus = gobjCommDB.mintCSV_Write_Status
         If lngStatus = 0 Then
             With gobjCommDB
@@ -2408,15 +2397,12 @@ Public Class mFrmMT2313
     ''' store has no totals row gets zero bases, and a zero base prints as 0.
     ''' </summary>
     Private Sub subTenpo_Total_To_Main_Yosan()
-        Dim wLngCount As Integer
         Dim wintCount As Integer
         Dim wDrMainFind As DataRow
         Dim wDrTENPO As DataRow
         Dim wKey(0) As Object
 
-        wLngCount = gdtbMain.Rows.Count - 1
-
-        For wintCount = 0 To wLngCount
+        For wintCount = 0 To gdtbMain.Rows.Count - 1
             wDrMainFind = gdtbMain.Rows(wintCount)
             wKey(0) = CInt(wDrMainFind.Item("TENPO"))
             wDrTENPO = gdtbTenpo.Rows.Find(wKey)
