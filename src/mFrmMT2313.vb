@@ -470,7 +470,7 @@ Public Class mFrmMT2313
 
     Private Sub subＣＳＶ書出処理()
 
-        Dim lngStatus As Integer
+        Dim intStatus As Integer
 
         '-- CSV書出し
         With gobjCommDB
@@ -495,9 +495,9 @@ Public Class mFrmMT2313
 
         Call gobjCommDB.pfcCSV_Write_Main()
 
-        lngStatus = gobjCommDB.mintCSV_Write_Status
+        intStatus = gobjCommDB.mintCSV_Write_Status
         ' Only status 0 goes on to write. Any other status only shows its message.
-        If lngStatus = 0 Then
+        If intStatus = 0 Then
             If fncCSV_Write_Head() = True Then
                 If fncCSV_Write_Item() = True Then
                     With gobjCommDB
@@ -509,14 +509,14 @@ Public Class mFrmMT2313
                     gstrIniCSV_WRITE_PATHLast = gobjCommDB.mstrCSV_Write_Path
                 End If
             End If
-        ElseIf lngStatus = 1 Then
+        ElseIf intStatus = 1 Then
             With gobjCommDB
                 If .FncGET_MSG(21, 21) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
                 gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
             End With
-        ElseIf lngStatus = 2 Then
+        ElseIf intStatus = 2 Then
             With gobjCommDB
                 If .FncGET_MSG(22, 22) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
@@ -593,7 +593,7 @@ Public Class mFrmMT2313
 
         Dim strData As String
         Dim header_max As Integer
-        Dim mIntI As Integer
+        Dim intI As Integer
 
         ' The fiscal-year type writes 12 periods (slots 11 to 0) and the others write 13 (slots 12
         ' to 0). This must stay in step with fncCSV_Write_Item, which leaves out the _12 triple
@@ -616,37 +616,37 @@ Public Class mFrmMT2313
                 ' The oldest period comes first. Each period has three headings: header A items 15
                 ' and 17 (数量 and 金額 in the default definition), then the chosen ratio name. These
                 ' match the three values per period in every data row.
-                For mIntI = header_max To 0 Step -1
-                    strData = strData & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm15 & ","
-                    strData = strData & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm17 & ","
+                For intI = header_max To 0 Step -1
+                    strData = strData & Format(gudtDataHani(intI).intDate_E, "0000/00/00") & "_" & gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm15 & ","
+                    strData = strData & Format(gudtDataHani(intI).intDate_E, "0000/00/00") & "_" & gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm17 & ","
                     Select Case gintRituType
                         Case 1
-                            strData = strData & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm1 & ","
+                            strData = strData & Format(gudtDataHani(intI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm1 & ","
                         Case 2
-                            strData = strData & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm2 & ","
+                            strData = strData & Format(gudtDataHani(intI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm2 & ","
                         Case 3
-                            strData = strData & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm3 & ","
+                            strData = strData & Format(gudtDataHani(intI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm3 & ","
                         Case 4
-                            strData = strData & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm4 & ","
+                            strData = strData & Format(gudtDataHani(intI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm4 & ","
                     End Select
-                Next mIntI
+                Next intI
             Case Else
                 ' Multi-day ranges are labelled with start and end dates. For example, the integer
                 ' 20240501 formats as 2024/05/01.
-                For mIntI = header_max To 0 Step -1
-                    strData = strData & Format(gudtDataHani(mIntI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm15 & ","
-                    strData = strData & Format(gudtDataHani(mIntI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm17 & ","
+                For intI = header_max To 0 Step -1
+                    strData = strData & Format(gudtDataHani(intI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(intI).intDate_E, "0000/00/00") & "_" & gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm15 & ","
+                    strData = strData & Format(gudtDataHani(intI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(intI).intDate_E, "0000/00/00") & "_" & gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm17 & ","
                     Select Case gintRituType
                         Case 1
-                            strData = strData & Format(gudtDataHani(mIntI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm1 & ","
+                            strData = strData & Format(gudtDataHani(intI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(intI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm1 & ","
                         Case 2
-                            strData = strData & Format(gudtDataHani(mIntI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm2 & ","
+                            strData = strData & Format(gudtDataHani(intI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(intI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm2 & ","
                         Case 3
-                            strData = strData & Format(gudtDataHani(mIntI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm3 & ","
+                            strData = strData & Format(gudtDataHani(intI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(intI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm3 & ","
                         Case 4
-                            strData = strData & Format(gudtDataHani(mIntI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(mIntI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm4 & ","
+                            strData = strData & Format(gudtDataHani(intI).intDate_S, "0000/00/00") & "-" & Format(gudtDataHani(intI).intDate_E, "0000/00/00") & "_" & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm4 & ","
                     End Select
-                Next mIntI
+                Next intI
         End Select
 
 
@@ -669,7 +669,7 @@ Public Class mFrmMT2313
         Dim strData As String
         Dim intColumn As Integer
         Dim intCount As Integer
-        Dim drMST_BUMON As DataRow
+        Dim drMain As DataRow
         Dim header As String
 
         intColumn = gdtbMain.Columns.Count
@@ -679,7 +679,7 @@ Public Class mFrmMT2313
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = intCount
         ' Returns True unless a write fails. An empty table writes nothing and returns True.
         fncCSV_Write_Item = True
-        For Each drMST_BUMON In gdtbMain.Rows
+        For Each drMain In gdtbMain.Rows
 
             intCount = intCount + 1
             gFrmプリント範囲.CntFP.mcntFPintPbar(1) = intCount
@@ -688,165 +688,165 @@ Public Class mFrmMT2313
             strData = ""
             ' Store 99999 is the all-stores row. The store column stays empty, and the name is
             ' header B's first heading followed by 合計.
-            If CInt(drMST_BUMON.Item("TENPO")) = 99999 Then
+            If CInt(drMain.Item("TENPO")) = 99999 Then
                 strData = strData & ","
                 strData = strData & header & "合計,"
             Else
-                strData = strData & drMST_BUMON.Item("TENPO").ToString & ","
-                strData = strData & gFnc店舗名称取得(CInt(drMST_BUMON.Item("TENPO"))) & ","
+                strData = strData & drMain.Item("TENPO").ToString & ","
+                strData = strData & gFnc店舗名称取得(CInt(drMain.Item("TENPO"))) & ","
             End If
-            strData = strData & drMST_BUMON.Item("SIIRE").ToString & ","
-            strData = strData & gFnc仕入名称取得(CInt(drMST_BUMON.Item("SIIRE"))) & ","
+            strData = strData & drMain.Item("SIIRE").ToString & ","
+            strData = strData & gFnc仕入名称取得(CInt(drMain.Item("SIIRE"))) & ","
 
             ' The _12 triple exists only for the 13-period types, in step with header_max in
             ' fncCSV_Write_Title.
             If gint推移Type <> 4 Then
                 '基本の場合金額も入れなければならないため
-                strData = strData & drMST_BUMON.Item("KOSU_12").ToString & ","
-                strData = strData & drMST_BUMON.Item("DKEI_12").ToString & ","
+                strData = strData & drMain.Item("KOSU_12").ToString & ","
+                strData = strData & drMain.Item("DKEI_12").ToString & ","
                 ' A zero amount or a zero base prints 0 with no decimals instead of dividing.
                 ' Otherwise the ratio is DKEI / YOSAN * 100 to two decimals; for example, 80000 /
                 ' 100000 gives 80.00. Type 9999 divides the other way round.
-                If CDec(drMST_BUMON.Item("DKEI_12")) = 0 Or CDec(drMST_BUMON.Item("YOSAN_12")) = 0 Then
+                If CDec(drMain.Item("DKEI_12")) = 0 Or CDec(drMain.Item("YOSAN_12")) = 0 Then
                     strData = strData & Format(0, "###0") & ","
                 Else
                     If gintRituType = 9999 Then
-                        strData = strData & Format(CDec(drMST_BUMON.Item("YOSAN_12")) / CDec(drMST_BUMON.Item("DKEI_12")) * 100, "###0.00") & ","
+                        strData = strData & Format(CDec(drMain.Item("YOSAN_12")) / CDec(drMain.Item("DKEI_12")) * 100, "###0.00") & ","
                     Else
-                        strData = strData & Format(CDec(drMST_BUMON.Item("DKEI_12")) / CDec(drMST_BUMON.Item("YOSAN_12")) * 100, "###0.00") & ","
+                        strData = strData & Format(CDec(drMain.Item("DKEI_12")) / CDec(drMain.Item("YOSAN_12")) * 100, "###0.00") & ","
                     End If
                 End If
             End If
-            strData = strData & drMST_BUMON.Item("KOSU_11").ToString & ","
-            strData = strData & drMST_BUMON.Item("DKEI_11").ToString & ","
-            If CDec(drMST_BUMON.Item("DKEI_11")) = 0 Or CDec(drMST_BUMON.Item("YOSAN_11")) = 0 Then
+            strData = strData & drMain.Item("KOSU_11").ToString & ","
+            strData = strData & drMain.Item("DKEI_11").ToString & ","
+            If CDec(drMain.Item("DKEI_11")) = 0 Or CDec(drMain.Item("YOSAN_11")) = 0 Then
                 strData = strData & Format(0, "###0") & ","
             Else
                 If gintRituType = 9999 Then
-                    strData = strData & Format(CDec(drMST_BUMON.Item("YOSAN_11")) / CDec(drMST_BUMON.Item("DKEI_11")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("YOSAN_11")) / CDec(drMain.Item("DKEI_11")) * 100, "###0.00") & ","
                 Else
-                    strData = strData & Format(CDec(drMST_BUMON.Item("DKEI_11")) / CDec(drMST_BUMON.Item("YOSAN_11")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("DKEI_11")) / CDec(drMain.Item("YOSAN_11")) * 100, "###0.00") & ","
                 End If
             End If
-            strData = strData & drMST_BUMON.Item("KOSU_10").ToString & ","
-            strData = strData & drMST_BUMON.Item("DKEI_10").ToString & ","
-            If CDec(drMST_BUMON.Item("DKEI_10")) = 0 Or CDec(drMST_BUMON.Item("YOSAN_10")) = 0 Then
+            strData = strData & drMain.Item("KOSU_10").ToString & ","
+            strData = strData & drMain.Item("DKEI_10").ToString & ","
+            If CDec(drMain.Item("DKEI_10")) = 0 Or CDec(drMain.Item("YOSAN_10")) = 0 Then
                 strData = strData & Format(0, "###0") & ","
             Else
                 If gintRituType = 9999 Then
-                    strData = strData & Format(CDec(drMST_BUMON.Item("YOSAN_10")) / CDec(drMST_BUMON.Item("DKEI_10")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("YOSAN_10")) / CDec(drMain.Item("DKEI_10")) * 100, "###0.00") & ","
                 Else
-                    strData = strData & Format(CDec(drMST_BUMON.Item("DKEI_10")) / CDec(drMST_BUMON.Item("YOSAN_10")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("DKEI_10")) / CDec(drMain.Item("YOSAN_10")) * 100, "###0.00") & ","
                 End If
             End If
-            strData = strData & drMST_BUMON.Item("KOSU_9").ToString & ","
-            strData = strData & drMST_BUMON.Item("DKEI_9").ToString & ","
-            If CDec(drMST_BUMON.Item("DKEI_9")) = 0 Or CDec(drMST_BUMON.Item("YOSAN_9")) = 0 Then
+            strData = strData & drMain.Item("KOSU_9").ToString & ","
+            strData = strData & drMain.Item("DKEI_9").ToString & ","
+            If CDec(drMain.Item("DKEI_9")) = 0 Or CDec(drMain.Item("YOSAN_9")) = 0 Then
                 strData = strData & Format(0, "###0") & ","
             Else
                 If gintRituType = 9999 Then
-                    strData = strData & Format(CDec(drMST_BUMON.Item("YOSAN_9")) / CDec(drMST_BUMON.Item("DKEI_9")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("YOSAN_9")) / CDec(drMain.Item("DKEI_9")) * 100, "###0.00") & ","
                 Else
-                    strData = strData & Format(CDec(drMST_BUMON.Item("DKEI_9")) / CDec(drMST_BUMON.Item("YOSAN_9")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("DKEI_9")) / CDec(drMain.Item("YOSAN_9")) * 100, "###0.00") & ","
                 End If
             End If
-            strData = strData & drMST_BUMON.Item("KOSU_8").ToString & ","
-            strData = strData & drMST_BUMON.Item("DKEI_8").ToString & ","
-            If CDec(drMST_BUMON.Item("DKEI_8")) = 0 Or CDec(drMST_BUMON.Item("YOSAN_8")) = 0 Then
+            strData = strData & drMain.Item("KOSU_8").ToString & ","
+            strData = strData & drMain.Item("DKEI_8").ToString & ","
+            If CDec(drMain.Item("DKEI_8")) = 0 Or CDec(drMain.Item("YOSAN_8")) = 0 Then
                 strData = strData & Format(0, "###0") & ","
             Else
                 If gintRituType = 9999 Then
-                    strData = strData & Format(CDec(drMST_BUMON.Item("YOSAN_8")) / CDec(drMST_BUMON.Item("DKEI_8")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("YOSAN_8")) / CDec(drMain.Item("DKEI_8")) * 100, "###0.00") & ","
                 Else
-                    strData = strData & Format(CDec(drMST_BUMON.Item("DKEI_8")) / CDec(drMST_BUMON.Item("YOSAN_8")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("DKEI_8")) / CDec(drMain.Item("YOSAN_8")) * 100, "###0.00") & ","
                 End If
             End If
-            strData = strData & drMST_BUMON.Item("KOSU_7").ToString & ","
-            strData = strData & drMST_BUMON.Item("DKEI_7").ToString & ","
-            If CDec(drMST_BUMON.Item("DKEI_7")) = 0 Or CDec(drMST_BUMON.Item("YOSAN_7")) = 0 Then
+            strData = strData & drMain.Item("KOSU_7").ToString & ","
+            strData = strData & drMain.Item("DKEI_7").ToString & ","
+            If CDec(drMain.Item("DKEI_7")) = 0 Or CDec(drMain.Item("YOSAN_7")) = 0 Then
                 strData = strData & Format(0, "###0") & ","
             Else
                 If gintRituType = 9999 Then
-                    strData = strData & Format(CDec(drMST_BUMON.Item("YOSAN_7")) / CDec(drMST_BUMON.Item("DKEI_7")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("YOSAN_7")) / CDec(drMain.Item("DKEI_7")) * 100, "###0.00") & ","
                 Else
-                    strData = strData & Format(CDec(drMST_BUMON.Item("DKEI_7")) / CDec(drMST_BUMON.Item("YOSAN_7")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("DKEI_7")) / CDec(drMain.Item("YOSAN_7")) * 100, "###0.00") & ","
                 End If
             End If
-            strData = strData & drMST_BUMON.Item("KOSU_6").ToString & ","
-            strData = strData & drMST_BUMON.Item("DKEI_6").ToString & ","
-            If CDec(drMST_BUMON.Item("DKEI_6")) = 0 Or CDec(drMST_BUMON.Item("YOSAN_6")) = 0 Then
+            strData = strData & drMain.Item("KOSU_6").ToString & ","
+            strData = strData & drMain.Item("DKEI_6").ToString & ","
+            If CDec(drMain.Item("DKEI_6")) = 0 Or CDec(drMain.Item("YOSAN_6")) = 0 Then
                 strData = strData & Format(0, "###0") & ","
             Else
                 If gintRituType = 9999 Then
-                    strData = strData & Format(CDec(drMST_BUMON.Item("YOSAN_6")) / CDec(drMST_BUMON.Item("DKEI_6")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("YOSAN_6")) / CDec(drMain.Item("DKEI_6")) * 100, "###0.00") & ","
                 Else
-                    strData = strData & Format(CDec(drMST_BUMON.Item("DKEI_6")) / CDec(drMST_BUMON.Item("YOSAN_6")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("DKEI_6")) / CDec(drMain.Item("YOSAN_6")) * 100, "###0.00") & ","
                 End If
             End If
-            strData = strData & drMST_BUMON.Item("KOSU_5").ToString & ","
-            strData = strData & drMST_BUMON.Item("DKEI_5").ToString & ","
-            If CDec(drMST_BUMON.Item("DKEI_5")) = 0 Or CDec(drMST_BUMON.Item("YOSAN_5")) = 0 Then
+            strData = strData & drMain.Item("KOSU_5").ToString & ","
+            strData = strData & drMain.Item("DKEI_5").ToString & ","
+            If CDec(drMain.Item("DKEI_5")) = 0 Or CDec(drMain.Item("YOSAN_5")) = 0 Then
                 strData = strData & Format(0, "###0") & ","
             Else
                 If gintRituType = 9999 Then
-                    strData = strData & Format(CDec(drMST_BUMON.Item("YOSAN_5")) / CDec(drMST_BUMON.Item("DKEI_5")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("YOSAN_5")) / CDec(drMain.Item("DKEI_5")) * 100, "###0.00") & ","
                 Else
-                    strData = strData & Format(CDec(drMST_BUMON.Item("DKEI_5")) / CDec(drMST_BUMON.Item("YOSAN_5")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("DKEI_5")) / CDec(drMain.Item("YOSAN_5")) * 100, "###0.00") & ","
                 End If
             End If
-            strData = strData & drMST_BUMON.Item("KOSU_4").ToString & ","
-            strData = strData & drMST_BUMON.Item("DKEI_4").ToString & ","
-            If CDec(drMST_BUMON.Item("DKEI_4")) = 0 Or CDec(drMST_BUMON.Item("YOSAN_4")) = 0 Then
+            strData = strData & drMain.Item("KOSU_4").ToString & ","
+            strData = strData & drMain.Item("DKEI_4").ToString & ","
+            If CDec(drMain.Item("DKEI_4")) = 0 Or CDec(drMain.Item("YOSAN_4")) = 0 Then
                 strData = strData & Format(0, "###0") & ","
             Else
                 If gintRituType = 9999 Then
-                    strData = strData & Format(CDec(drMST_BUMON.Item("YOSAN_4")) / CDec(drMST_BUMON.Item("DKEI_4")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("YOSAN_4")) / CDec(drMain.Item("DKEI_4")) * 100, "###0.00") & ","
                 Else
-                    strData = strData & Format(CDec(drMST_BUMON.Item("DKEI_4")) / CDec(drMST_BUMON.Item("YOSAN_4")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("DKEI_4")) / CDec(drMain.Item("YOSAN_4")) * 100, "###0.00") & ","
                 End If
             End If
-            strData = strData & drMST_BUMON.Item("KOSU_3").ToString & ","
-            strData = strData & drMST_BUMON.Item("DKEI_3").ToString & ","
-            If CDec(drMST_BUMON.Item("DKEI_3")) = 0 Or CDec(drMST_BUMON.Item("YOSAN_3")) = 0 Then
+            strData = strData & drMain.Item("KOSU_3").ToString & ","
+            strData = strData & drMain.Item("DKEI_3").ToString & ","
+            If CDec(drMain.Item("DKEI_3")) = 0 Or CDec(drMain.Item("YOSAN_3")) = 0 Then
                 strData = strData & Format(0, "###0") & ","
             Else
                 If gintRituType = 9999 Then
-                    strData = strData & Format(CDec(drMST_BUMON.Item("YOSAN_3")) / CDec(drMST_BUMON.Item("DKEI_3")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("YOSAN_3")) / CDec(drMain.Item("DKEI_3")) * 100, "###0.00") & ","
                 Else
-                    strData = strData & Format(CDec(drMST_BUMON.Item("DKEI_3")) / CDec(drMST_BUMON.Item("YOSAN_3")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("DKEI_3")) / CDec(drMain.Item("YOSAN_3")) * 100, "###0.00") & ","
                 End If
             End If
-            strData = strData & drMST_BUMON.Item("KOSU_2").ToString & ","
-            strData = strData & drMST_BUMON.Item("DKEI_2").ToString & ","
-            If CDec(drMST_BUMON.Item("DKEI_2")) = 0 Or CDec(drMST_BUMON.Item("YOSAN_2")) = 0 Then
+            strData = strData & drMain.Item("KOSU_2").ToString & ","
+            strData = strData & drMain.Item("DKEI_2").ToString & ","
+            If CDec(drMain.Item("DKEI_2")) = 0 Or CDec(drMain.Item("YOSAN_2")) = 0 Then
                 strData = strData & Format(0, "###0") & ","
             Else
                 If gintRituType = 9999 Then
-                    strData = strData & Format(CDec(drMST_BUMON.Item("YOSAN_2")) / CDec(drMST_BUMON.Item("DKEI_2")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("YOSAN_2")) / CDec(drMain.Item("DKEI_2")) * 100, "###0.00") & ","
                 Else
-                    strData = strData & Format(CDec(drMST_BUMON.Item("DKEI_2")) / CDec(drMST_BUMON.Item("YOSAN_2")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("DKEI_2")) / CDec(drMain.Item("YOSAN_2")) * 100, "###0.00") & ","
                 End If
             End If
-            strData = strData & drMST_BUMON.Item("KOSU_1").ToString & ","
-            strData = strData & drMST_BUMON.Item("DKEI_1").ToString & ","
-            If CDec(drMST_BUMON.Item("DKEI_1")) = 0 Or CDec(drMST_BUMON.Item("YOSAN_1")) = 0 Then
+            strData = strData & drMain.Item("KOSU_1").ToString & ","
+            strData = strData & drMain.Item("DKEI_1").ToString & ","
+            If CDec(drMain.Item("DKEI_1")) = 0 Or CDec(drMain.Item("YOSAN_1")) = 0 Then
                 strData = strData & Format(0, "###0") & ","
             Else
                 If gintRituType = 9999 Then
-                    strData = strData & Format(CDec(drMST_BUMON.Item("YOSAN_1")) / CDec(drMST_BUMON.Item("DKEI_1")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("YOSAN_1")) / CDec(drMain.Item("DKEI_1")) * 100, "###0.00") & ","
                 Else
-                    strData = strData & Format(CDec(drMST_BUMON.Item("DKEI_1")) / CDec(drMST_BUMON.Item("YOSAN_1")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("DKEI_1")) / CDec(drMain.Item("YOSAN_1")) * 100, "###0.00") & ","
                 End If
             End If
-            strData = strData & drMST_BUMON.Item("KOSU").ToString & ","
-            strData = strData & drMST_BUMON.Item("DKEI").ToString & ","
-            If CDec(drMST_BUMON.Item("DKEI")) = 0 Or CDec(drMST_BUMON.Item("YOSAN")) = 0 Then
+            strData = strData & drMain.Item("KOSU").ToString & ","
+            strData = strData & drMain.Item("DKEI").ToString & ","
+            If CDec(drMain.Item("DKEI")) = 0 Or CDec(drMain.Item("YOSAN")) = 0 Then
                 strData = strData & Format(0, "###0") & ","
             Else
                 If gintRituType = 9999 Then
-                    strData = strData & Format(CDec(drMST_BUMON.Item("YOSAN")) / CDec(drMST_BUMON.Item("DKEI")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("YOSAN")) / CDec(drMain.Item("DKEI")) * 100, "###0.00") & ","
                 Else
-                    strData = strData & Format(CDec(drMST_BUMON.Item("DKEI")) / CDec(drMST_BUMON.Item("YOSAN")) * 100, "###0.00") & ","
+                    strData = strData & Format(CDec(drMain.Item("DKEI")) / CDec(drMain.Item("YOSAN")) * 100, "###0.00") & ","
                 End If
             End If
 
@@ -1460,8 +1460,8 @@ Public Class mFrmMT2313
 
     Private Sub subRowData_Syori(ByVal intMode As Integer, ByVal intTYpe As Integer, ByVal dROW As DataRow)
 
-        Dim mintKey(1) As Object
-        Dim mintKey1(0) As Object
+        Dim objKey(1) As Object
+        Dim objKey1(0) As Object
         Dim drMainFind As DataRow
 
 
@@ -1495,9 +1495,9 @@ Public Class mFrmMT2313
         ' With both store boxes ticked, each result row is added twice: once under its own store
         ' and once under 99999.
         If gblnItemTenpo = True Then
-            mintKey(0) = gItemData.intTENPO
-            mintKey(1) = gItemData.intSiire
-            drMainFind = gdtbMain.Rows.Find(mintKey)
+            objKey(0) = gItemData.intTENPO
+            objKey(1) = gItemData.intSiire
+            drMainFind = gdtbMain.Rows.Find(objKey)
             If drMainFind Is Nothing Then
                 Call subMain_Insert(intMode, intTYpe)
             Else
@@ -1506,8 +1506,8 @@ Public Class mFrmMT2313
             ' Store totals of DKEI are kept only for the share ratio. They replace YOSAN after all
             ' periods are read.
             If gintRituType = 3 Then
-                mintKey1(0) = gItemData.intTENPO
-                drMainFind = gdtbTenpo.Rows.Find(mintKey1)
+                objKey1(0) = gItemData.intTENPO
+                drMainFind = gdtbTenpo.Rows.Find(objKey1)
                 If drMainFind Is Nothing Then
                     Call subTenpo_Insert(intTYpe)
                 Else
@@ -1519,17 +1519,17 @@ Public Class mFrmMT2313
             ' The store number is overwritten with 99999 for the all-stores row, so the per-store
             ' block above must run first. Both blocks read the same gItemData.
             gItemData.intTENPO = 99999
-            mintKey(0) = gItemData.intTENPO
-            mintKey(1) = gItemData.intSiire
-            drMainFind = gdtbMain.Rows.Find(mintKey)
+            objKey(0) = gItemData.intTENPO
+            objKey(1) = gItemData.intSiire
+            drMainFind = gdtbMain.Rows.Find(objKey)
             If drMainFind Is Nothing Then
                 Call subMain_Insert(intMode, intTYpe)
             Else
                 Call subMain_Update(intMode, intTYpe, drMainFind)
             End If
             If gintRituType = 3 Then
-                mintKey1(0) = gItemData.intTENPO
-                drMainFind = gdtbTenpo.Rows.Find(mintKey1)
+                objKey1(0) = gItemData.intTENPO
+                drMainFind = gdtbTenpo.Rows.Find(objKey1)
                 If drMainFind Is Nothing Then
                     Call subTenpo_Insert(intTYpe)
                 Else
@@ -1694,7 +1694,7 @@ Public Class mFrmMT2313
 
     Private Sub gFrmプリント範囲_Out(ByVal intNo As Integer)
 
-        Dim frmhokan As New mFrmRptPrint
+        Dim frmRptPrint As New mFrmRptPrint
         Dim intPDF_Flag As Integer
 
         Dim frmS As FrmMT2313_設定
@@ -1740,8 +1740,8 @@ Public Class mFrmMT2313
                             ' 2 for direct print (F6) and 3 for PDF (F7).
                             gintPrintType = 1
 
-                            frmhokan.ShowDialog()
-                            frmhokan = Nothing
+                            frmRptPrint.ShowDialog()
+                            frmRptPrint = Nothing
 
                         End If
 
@@ -1764,9 +1764,9 @@ Public Class mFrmMT2313
                             gFrmプリント範囲.CntFP.Refresh()
                             gintPrintType = 2
                             'プレビュー画面起動
-                            frmhokan.ShowDialog()
+                            frmRptPrint.ShowDialog()
 
-                            frmhokan = Nothing
+                            frmRptPrint = Nothing
 
                             With gobjCommDB
                                 If .FncGET_MSG(25, 25) = True Then
@@ -1800,8 +1800,8 @@ Public Class mFrmMT2313
                             ' Other statuses leave just the message shown by that function.
                             If intPDF_Flag = 0 Then
                                 gintPrintType = 3
-                                frmhokan.ShowDialog()
-                                frmhokan = Nothing
+                                frmRptPrint.ShowDialog()
+                                frmRptPrint = Nothing
                             End If
                         Else
                             'レポートに印刷するデータが無いとき
@@ -2055,7 +2055,7 @@ Public Class mFrmMT2313
     '**********************************************************************
     Private Function subPDFFile_Out() As Integer
 
-        Dim lngStatus As Integer
+        Dim intStatus As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(gHeaderTitle, "　", "") & "ＰＤＦ書出し"
         gobjCommDB.mstrCSV_Write_Path = gstrIniPDF_PATH
@@ -2065,22 +2065,22 @@ Public Class mFrmMT2313
 
         Call gobjCommDB.pfcCSV_Write_Main()
 
-        lngStatus = gobjCommDB.mintCSV_Write_Status
-        If lngStatus = 0 Then
+        intStatus = gobjCommDB.mintCSV_Write_Status
+        If intStatus = 0 Then
             With gobjCommDB
                 If .FncGET_MSG(29, 29) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
             End With
             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
-        ElseIf lngStatus = 1 Then
+        ElseIf intStatus = 1 Then
             With gobjCommDB
                 If .FncGET_MSG(21, 21) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
                 gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
             End With
-        ElseIf lngStatus = 2 Then
+        ElseIf intStatus = 2 Then
             With gobjCommDB
                 If .FncGET_MSG(23, 23) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
@@ -2095,14 +2095,14 @@ Public Class mFrmMT2313
                 gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
             End With
         End If
-        subPDFFile_Out = lngStatus
+        subPDFFile_Out = intStatus
     End Function
 #End Region
     Private Sub subプリント実行処理()
 
-        Dim mint As Integer
+        Dim intI As Integer
         Dim mstrKey As String = "TENPO , SIIRE "
-        Dim drWork As DataTable
+        Dim dtbWork As DataTable
         Dim dvMain As DataView
         Dim drvMain As DataRowView
 
@@ -2173,16 +2173,16 @@ Public Class mFrmMT2313
 
             ' Index 0 is the base period and lands in the unsuffixed columns; index 12 is the
             ' oldest. The progress bar shows 2 to 14 here.
-            For mint = 0 To 12
-                .CntFP.mcntFPintPbar(1) = mint + 2
+            For intI = 0 To 12
+                .CntFP.mcntFPintPbar(1) = intI + 2
                 .CntFP.cntsubFP_Disp(6)
                 With gFrm集計明細
                     .gPara基本(1).blnWhereFlag = True
-                    .gPara基本(1).lngFrom = gudtDataHani(mint).intDate_S
-                    .gPara基本(1).lngTo = gudtDataHani(mint).intDate_E
+                    .gPara基本(1).lngFrom = gudtDataHani(intI).intDate_S
+                    .gPara基本(1).lngTo = gudtDataHani(intI).intDate_E
                     .ShowDialog()
                 End With
-                Call subdtbData_To_dtbMain_Syori(1, mint)
+                Call subdtbData_To_dtbMain_Syori(1, intI)
             Next
             ' Year-on-year needs a second round of 13 queries over the ranges moved back one year.
             ' sub集計明細_共通項目作成 resets the parameters, so the grouping and get flags are set again
@@ -2196,18 +2196,18 @@ Public Class mFrmMT2313
 
                 gFrm集計明細.gPara明細(2).blnGetFlag = True
 
-                For mint = 0 To 12
+                For intI = 0 To 12
 
                     ' This pass shows 15 to 27.
-                    .CntFP.mcntFPintPbar(1) = mint + 15
+                    .CntFP.mcntFPintPbar(1) = intI + 15
                     .CntFP.cntsubFP_Disp(6)
                     With gFrm集計明細
                         .gPara基本(1).blnWhereFlag = True
-                        .gPara基本(1).lngFrom = gudtDataHani(mint).intDate_ZS
-                        .gPara基本(1).lngTo = gudtDataHani(mint).intDate_ZE
+                        .gPara基本(1).lngFrom = gudtDataHani(intI).intDate_ZS
+                        .gPara基本(1).lngTo = gudtDataHani(intI).intDate_ZE
                         .ShowDialog()
                     End With
-                    Call subdtbData_To_dtbMain_Syori(2, mint)
+                    Call subdtbData_To_dtbMain_Syori(2, intI)
                 Next
             End If
 
@@ -2230,14 +2230,14 @@ Public Class mFrmMT2313
             ' Rows are copied into a clone in store-then-supplier order, so each store's suppliers
             ' stay together and the 99999 rows come last. Clone keeps the columns, defaults and
             ' primary key, so the next run can still use Find and insert rows.
-            drWork = gdtbMain.Clone
+            dtbWork = gdtbMain.Clone
 
             dvMain.Sort = mstrKey
             For Each drvMain In dvMain
-                drWork.ImportRow(drvMain.Row)
+                dtbWork.ImportRow(drvMain.Row)
             Next
             gdtbMain.Clear()
-            gdtbMain = drWork
+            gdtbMain = dtbWork
 
             If gintRituType = 2 Then
                 .CntFP.mcntFPintPbar(1) = 29
