@@ -2279,12 +2279,12 @@ Public Class mFrmMT2313
     ''' itself. The fiscal-year type steps back 13 whole months.
     ''' </summary>
     Private Sub sub日付範囲_Set()
-        Dim pSTRDate As Date
-        Dim mDate As Integer
+        Dim dte基準日 As Date
+        Dim int日付 As Integer
         Dim wint As Integer
-        Dim mint日付 As Integer
+        Dim int前年日付 As Integer
 
-        pSTRDate = CDate(gFrmプリント範囲.txt日付From.Text)
+        dte基準日 = CDate(gFrmプリント範囲.txt日付From.Text)
         gobj日付管理.mint週開始 = gintIni週開始曜日
         gobj日付管理.mint期首 = gint期首
         gobj日付管理.mint締日 = gint締日
@@ -2292,47 +2292,47 @@ Public Class mFrmMT2313
         ' For the fiscal-year type, stepping starts from mintEnd年日付 for the base date rather than
         ' from the base date itself.
         If gint推移Type = 4 Then
-            mDate = CInt(Format(pSTRDate, "yyyyMMdd"))
-            gobj日付管理.mintStartDate = CInt(mDate)
-            gobj日付管理.mintEndDate = CInt(mDate)
+            int日付 = CInt(Format(dte基準日, "yyyyMMdd"))
+            gobj日付管理.mintStartDate = int日付
+            gobj日付管理.mintEndDate = int日付
             gobj日付管理.Fnc日付範囲取得()
             gobj日付管理.Fnc年月範囲取得()
-            pSTRDate = CDate(Format(gobj日付管理.mintEnd年日付, "0000/00/00"))
+            dte基準日 = CDate(Format(gobj日付管理.mintEnd年日付, "0000/00/00"))
         End If
 
         For wint = 0 To 12
             Select Case gint推移Type
                 Case 1
-                    mDate = CInt(Format(pSTRDate.AddDays(wint * -1), "yyyyMMdd"))
+                    int日付 = CInt(Format(dte基準日.AddDays(wint * -1), "yyyyMMdd"))
                 Case 2
-                    mDate = CInt(Format(pSTRDate.AddDays(wint * -7), "yyyyMMdd"))
+                    int日付 = CInt(Format(dte基準日.AddDays(wint * -7), "yyyyMMdd"))
                 Case 3
                     ' AddMonths clamps to the last day of the month. For example, 2024/03/31
                     ' stepped back one month gives 2024/02/29.
-                    mDate = CInt(Format(pSTRDate.AddMonths(wint * -1), "yyyyMMdd"))
+                    int日付 = CInt(Format(dte基準日.AddMonths(wint * -1), "yyyyMMdd"))
                 Case 4
-                    mDate = CInt(Format(pSTRDate.AddMonths(wint * -1), "yyyyMMdd"))
+                    int日付 = CInt(Format(dte基準日.AddMonths(wint * -1), "yyyyMMdd"))
             End Select
             ' This is the same calendar date one year earlier, used only by the year-on-year
             ' ratio. AddYears turns 29 February into 28 February, so 20240229 gives 20230228.
-            mint日付 = CInt(Format(CDate(Format(mDate, "0000/00/00")).AddYears(-1), "yyyyMMdd"))
+            int前年日付 = CInt(Format(CDate(Format(int日付, "0000/00/00")).AddYears(-1), "yyyyMMdd"))
 
-            gobj日付管理.mintStartDate = CInt(mDate)
-            gobj日付管理.mintEndDate = CInt(mDate)
+            gobj日付管理.mintStartDate = int日付
+            gobj日付管理.mintEndDate = int日付
 
             gobj日付管理.Fnc日付範囲取得()
             gobj日付管理.Fnc年月範囲取得()
 
             Select Case gint推移Type
                 Case 1
-                    gudtDataHani(wint).intDate_S = CInt(mDate)
-                    gudtDataHani(wint).intDate_E = CInt(mDate)
+                    gudtDataHani(wint).intDate_S = int日付
+                    gudtDataHani(wint).intDate_E = int日付
                 Case 2
                     gudtDataHani(wint).intDate_S = gobj日付管理.mintStart週日付
                     ' Slot 0 stops at the base date, so the current week counts only up to that
                     ' day.
                     If wint = 0 Then
-                        gudtDataHani(wint).intDate_E = CInt(mDate)
+                        gudtDataHani(wint).intDate_E = int日付
                     Else
                         gudtDataHani(wint).intDate_E = gobj日付管理.mintEnd週日付
                     End If
@@ -2341,7 +2341,7 @@ Public Class mFrmMT2313
                     ' Slot 0 stops at the base date, so the current month counts only up to that
                     ' day.
                     If wint = 0 Then
-                        gudtDataHani(wint).intDate_E = CInt(mDate)
+                        gudtDataHani(wint).intDate_E = int日付
                     Else
 
                         gudtDataHani(wint).intDate_E = gobj日付管理.mintEnd月日付
@@ -2354,29 +2354,29 @@ Public Class mFrmMT2313
 
             '      前年度の日付の始まりと終わり
             If gintRituType = 2 Then
-                gobj日付管理.mintStartDate = CInt(mint日付)
-                gobj日付管理.mintEndDate = CInt(mint日付)
+                gobj日付管理.mintStartDate = int前年日付
+                gobj日付管理.mintEndDate = int前年日付
 
                 gobj日付管理.Fnc日付範囲取得()
                 gobj日付管理.Fnc年月範囲取得()
 
                 Select Case gint推移Type
                     Case 1
-                        gudtDataHani(wint).intDate_ZS = CInt(mint日付)
-                        gudtDataHani(wint).intDate_ZE = CInt(mint日付)
+                        gudtDataHani(wint).intDate_ZS = int前年日付
+                        gudtDataHani(wint).intDate_ZE = int前年日付
                     Case 2
                         gudtDataHani(wint).intDate_ZS = gobj日付管理.mintStart週日付
                         If wint = 0 Then
                             ' Last year's slot 0 stops one year before the base date, matching the
                             ' partial current period.
-                            gudtDataHani(wint).intDate_ZE = CInt(mint日付)
+                            gudtDataHani(wint).intDate_ZE = int前年日付
                         Else
                             gudtDataHani(wint).intDate_ZE = gobj日付管理.mintEnd週日付
                         End If
                     Case 3
                         gudtDataHani(wint).intDate_ZS = gobj日付管理.mintStart月日付
                         If wint = 0 Then
-                            gudtDataHani(wint).intDate_ZE = CInt(mint日付)
+                            gudtDataHani(wint).intDate_ZE = int前年日付
                         Else
 
                             gudtDataHani(wint).intDate_ZE = gobj日付管理.mintEnd月日付
