@@ -21,7 +21,7 @@ Public Class RptMT2313_Out
     ''' every store footer reset it to 0, so the first detail row after each store break is always
     ''' shaded.
     ''' </summary>
-    Private i As Integer = 1
+    Private mint行色Cnt As Integer = 1
     Private mintGyo As Integer
     Private mintDataMax As Integer
     ''' <summary>
@@ -50,7 +50,7 @@ Public Class RptMT2313_Out
     ''' the first FetchData, setting the header labels and creating the bound fields that FetchData
     ''' fills.
     ''' </summary>
-    Private Sub RptMT2303_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
+    Private Sub RptMT2313_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
 
         '小計によるページ数設定処理
         If gintIniTotalPage = 1 Then
@@ -78,8 +78,8 @@ Public Class RptMT2313_Out
         Me.txtTENPO_KOSU_12.Visible = True
         Me.txtTENPO_URKEI_12.Visible = True
         Me.txtTENPO_TASSEI_12.Visible = True
-        Select Case gint推移Type '1:月別、2:週別、3:日別、４:時間別
-            ' Hourly trend (4) hides the _12 column in the header, the detail and the store
+        Select Case gint推移Type '1:前１２日、2:前１２週、3:前１２月、4:本年度
+            ' The fiscal-year type (4) hides the _12 column in the header, the detail and the store
             ' footer. The lines above set the column visible first, so every other type shows it
             ' regardless of the layout default.
             Case 4
@@ -171,7 +171,7 @@ Public Class RptMT2313_Out
 
         ' The shading counter is reset to 0 here, although its declaration starts it at 1,
         ' together with the page and line counters.
-        i = 0
+        mint行色Cnt = 0
         mintPage = 0
         mintGyo = 0
 
@@ -211,10 +211,7 @@ Public Class RptMT2313_Out
 
     End Sub
 
-    Private Sub RptMT2303_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
-        Dim ubndRow As Integer = gdtbMain.Columns.Count '列数
-        Dim col As Integer = 0                          '列カウント
-
+    Private Sub RptMT2313_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
         '範囲外なら終了
         If mintI > mintDitailMax - 1 Then
             eArgs.EOF = True
@@ -439,10 +436,6 @@ Public Class RptMT2313_Out
     ''' row formats, so it uses the values of the row now being printed.
     ''' </summary>
     Private Sub Detail_Format(ByVal sender As Object, ByVal e As EventArgs) Handles Detail.Format
-        ' mbklinecolor is never assigned, so it holds the default, empty Color, and rows with an
-        ' odd counter get that as their background.
-        Dim mbklinecolor As Color
-
         '********************************************************************************************************
         '検索ダイアログへのジャンプ（店舗、仕入、部門）させる
         '********************************************************************************************************
@@ -452,15 +445,16 @@ Public Class RptMT2313_Out
         End If
 
         '背景色(行色)
-        If i Mod 2 = 0 Then
-            ' Because i starts at 0, rows 0, 2, 4 and so on within each store are shaded. i counts
+        If mint行色Cnt Mod 2 = 0 Then
+            ' Because it starts at 0, rows 0, 2, 4 and so on within each store are shaded. It counts
             ' formatted detail rows, not fetched rows.
             Me.Detail.BackColor = Color.Gainsboro
         Else
-            Me.Detail.BackColor = mbklinecolor
+            ' Rows with an odd counter get the default, empty Color as their background.
+            Me.Detail.BackColor = Color.Empty
         End If
 
-        i += 1
+        mint行色Cnt += 1
 
     End Sub
 
@@ -612,13 +606,11 @@ Public Class RptMT2313_Out
         End If
         ' This resets the shading counter, so each store's detail rows again start with a shaded
         ' row.
-        i = 0
+        mint行色Cnt = 0
     End Sub
     Private Sub subTenpo_Total_Get(intTENPO As Integer)
         Dim dr_sel As DataRow
         Dim as_sel(0) As Object
-        ' This local i shadows the class field i used for row shading, so the loop below writes
-        ' only the local counter.
         Dim i As Integer
         ' gdecTotal must have at least 13 slots. Slot 0 holds the overall total, matching TOTAL,
         ' and slots 1 to 12 hold the periods, matching TOTAL_1 to TOTAL_12.
@@ -654,7 +646,7 @@ Public Class RptMT2313_Out
 #Region "ヘッダー・検索条件設定処理"
     'ヘッダー見出し設定処理
     Private Sub subヘッダー項目設定処理()
-        ' Monthly trend (1) leaves the start-date labels blank and shows only the end dates; every
+        ' The daily type (1) leaves the start-date labels blank and shows only the end dates; every
         ' other type shows both.
         If gint推移Type = 1 Then
             Me.lblH1.Text = ""
