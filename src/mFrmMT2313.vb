@@ -1458,7 +1458,7 @@ Public Class mFrmMT2313
 
     End Sub
 
-    Private Sub subRowData_Syori(ByVal intMode As Integer, ByVal intTYpe As Integer, ByVal dROW As DataRow)
+    Private Sub subRowData_Syori(ByVal intMode As Integer, ByVal intType As Integer, ByVal dROW As DataRow)
 
         Dim objKey(1) As Object
         Dim objKey1(0) As Object
@@ -1499,9 +1499,9 @@ Public Class mFrmMT2313
             objKey(1) = gItemData.intSiire
             drMainFind = gdtbMain.Rows.Find(objKey)
             If drMainFind Is Nothing Then
-                Call subMain_Insert(intMode, intTYpe)
+                Call subMain_Insert(intMode, intType)
             Else
-                Call subMain_Update(intMode, intTYpe, drMainFind)
+                Call subMain_Update(intMode, intType, drMainFind)
             End If
             ' Store totals of DKEI are kept only for the share ratio. They replace YOSAN after all
             ' periods are read.
@@ -1509,9 +1509,9 @@ Public Class mFrmMT2313
                 objKey1(0) = gItemData.intTENPO
                 drMainFind = gdtbTenpo.Rows.Find(objKey1)
                 If drMainFind Is Nothing Then
-                    Call subTenpo_Insert(intTYpe)
+                    Call subTenpo_Insert(intType)
                 Else
-                    Call subTenpo_Update(intTYpe, drMainFind)
+                    Call subTenpo_Update(intType, drMainFind)
                 End If
             End If
         End If
@@ -1523,17 +1523,17 @@ Public Class mFrmMT2313
             objKey(1) = gItemData.intSiire
             drMainFind = gdtbMain.Rows.Find(objKey)
             If drMainFind Is Nothing Then
-                Call subMain_Insert(intMode, intTYpe)
+                Call subMain_Insert(intMode, intType)
             Else
-                Call subMain_Update(intMode, intTYpe, drMainFind)
+                Call subMain_Update(intMode, intType, drMainFind)
             End If
             If gintRituType = 3 Then
                 objKey1(0) = gItemData.intTENPO
                 drMainFind = gdtbTenpo.Rows.Find(objKey1)
                 If drMainFind Is Nothing Then
-                    Call subTenpo_Insert(intTYpe)
+                    Call subTenpo_Insert(intType)
                 Else
-                    Call subTenpo_Update(intTYpe, drMainFind)
+                    Call subTenpo_Update(intType, drMainFind)
                 End If
             End If
         End If
